@@ -15,14 +15,14 @@ Partial Public Class Admin_Default
             PV.PageRegister(Me.Page.Title.ToString, Request.UserHostAddress.ToString)
         End If
 
-        Session("Reading") = "False"
+        If IsPostBack Then Session("Reading") = "False"
         txtUserName.Focus()
     End Sub
 #End Region
 
 #Region "Login"
     Protected Sub imgBtnLogin_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles imgBtnLogin.Click
-        If txtUserName.Text = "" And txtPassword.Text = "" Then
+        If txtUserName.Text = "" Or txtPassword.Text = "" Then
             lblError.Text = "Please enter your Username and Password."
             txtUserName.Focus()
         Else
