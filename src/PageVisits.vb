@@ -5,7 +5,10 @@ Public Class PageVisits
         cmd.Parameters.AddWithValue("@PageName", PageName)
         cmd.Parameters.AddWithValue("@IP", IP)
         SQl.SqlCon.Open()
-        cmd.ExecuteNonQuery()
-        SQl.SqlCon.Close()
+        Try
+            cmd.ExecuteNonQuery()
+        Finally
+            SQl.SqlCon.Close()
+        End Try
     End Sub
 End Class

@@ -45,13 +45,16 @@ Partial Public Class Admin_Forgotpassword
             cmd.CommandText = "Select FullName,Email,Password,RegDate From Members Where Email=@Email And Active='True'"
             cmd.Parameters.AddWithValue("@Email", CStr(UserName))
             SQl.SqlCon.Open()
-            Dim Sdr As SqlDataReader = cmd.ExecuteReader()
-            If Sdr.Read() Then
-                Pass = Sdr.Item(0).ToString + "^" + Sdr.Item(1).ToString + "^" + Sdr.Item(2).ToString + "^" + Sdr.Item(3).ToString
-            Else
-                Pass = "Error"
-            End If
-            SQl.SqlCon.Close()
+            Try
+                Dim Sdr As SqlDataReader = cmd.ExecuteReader()
+                If Sdr.Read() Then
+                    Pass = Sdr.Item(0).ToString + "^" + Sdr.Item(1).ToString + "^" + Sdr.Item(2).ToString + "^" + Sdr.Item(3).ToString
+                Else
+                    Pass = "Error"
+                End If
+            Finally
+                SQl.SqlCon.Close()
+            End Try
         End If
         GetPassword = Pass
     End Function
