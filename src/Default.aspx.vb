@@ -10,9 +10,9 @@ Partial Public Class Admin_Default
 #Region "Page Load"
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         PV = New PageVisits()
-        If Session(Me.Page.Title.ToString()) Is Nothing Then
-            Session(Me.Page.Title.ToString()) = "off"
-            PV.PageRegister(Me.Page.Title.ToString, Request.UserHostAddress.ToString)
+        If Session(Me.Page.Title) Is Nothing Then
+            Session(Me.Page.Title) = "off"
+            PV.PageRegister(Me.Page.Title, Request.UserHostAddress)
         End If
 
         If IsPostBack Then Session("Reading") = "False"
@@ -53,8 +53,8 @@ Partial Public Class Admin_Default
                 SQl.SqlCon.Close()
                 'Error Handeling
                 'Writing Exception in Seesion
-                Session("Error") = "Error Code: 1<br/>" & ex.ToString & ""
-                Session("ErrorPage") = Me.Page.Title.ToString
+                Session("Error") = "Error Code: 1<br/>" & ex.ToString
+                Session("ErrorPage") = Me.Page.Title
                 'Redirect To ErrorPage.Aspx
                 Response.Redirect("ErrorPage.Aspx")
                 'Error Handeling

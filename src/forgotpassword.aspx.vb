@@ -14,9 +14,9 @@ Partial Public Class Admin_Forgotpassword
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         PV = New PageVisits()
-        If Session(Me.Page.Title.ToString()) Is Nothing Then
-            Session(Me.Page.Title.ToString()) = "off"
-            PV.PageRegister(Me.Page.Title.ToString, Request.UserHostAddress.ToString)
+        If Session(Me.Page.Title) Is Nothing Then
+            Session(Me.Page.Title) = "off"
+            PV.PageRegister(Me.Page.Title, Request.UserHostAddress)
         End If
     End Sub
     Protected Sub imgBtnSend_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles imgBtnSend.Click
